@@ -20,6 +20,27 @@ Public Class frmListsList
 
     Private session As Telroro.Framework.Platform.ESSession
 
+#Region "Constructors"
+    ''' <summary>
+    ''' Creates the form with the current session, its business objects, the edit buffer and the
+    ''' namespaces. The namespace combo stays locked until Load has bound it.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+
+        Me.session = Telroro.Framework.Windows.Components.LoginSession.GetCurrentSession(True)
+        Me.listsBO = Telroro.Tests.BLLFactory.Lists.Create()
+        Me.testCasesBO = Telroro.Tests.BLLFactory.TestCases.Create()
+        Me.namespacesBO = Telroro.Framework.Helpers.BLLFactory.Namespaces.Create()
+        Me.listDataSet = New Telroro.Tests.BE.Lists()
+        Me.namespacesDataSet = New Telroro.Framework.Helpers.BE.Namespaces()
+        Me.emptyNextLevelGID = Guid.NewGuid()
+        Me.backNextLevelGID = Guid.NewGuid()
+        Me.nextLevelNamespaceCombo_ValueChanged_Locked = True
+    End Sub
+#End Region
+
 #Region "Support for Ntier"
     ''' <summary>
     ''' True only while OnEditList loads a list into listDataSet.

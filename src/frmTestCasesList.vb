@@ -54,6 +54,27 @@ Public Class frmTestCasesList
     Private backNextLevelGID As Guid
 #End Region
 
+#Region "Constructors"
+    ''' <summary>
+    ''' Creates the form with the current session, its business objects, the edit buffer and the
+    ''' namespaces. The namespace combo stays locked until Load has bound it.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+
+        Me.session = Framework.Windows.Components.LoginSession.GetCurrentSession(True)
+        Me.testCasesBO = BLLFactory.TestCases.Create()
+        Me.actionsBO = BLLFactory.Actions.Create()
+        Me.namespacesBO = Framework.Helpers.BLLFactory.Namespaces.Create()
+        Me.testCaseDataSet = New BE.TestCases()
+        Me.namespacesDataSet = New Framework.Helpers.BE.Namespaces()
+        Me.emptyNextLevelGID = Guid.NewGuid()
+        Me.backNextLevelGID = Guid.NewGuid()
+        Me.nextLevelNamespaceCombo_ValueChanged_Locked = True
+    End Sub
+#End Region
+
 #Region "Nested classes"
     ''' <summary>
     ''' Drives the progress bar and label from engine messages. The bar maximum is the case's full
