@@ -74,7 +74,7 @@ Namespace Telroro.Framework.Windows.Helper
         End Sub
 
         ''' <summary>
-        ''' Fills the combo's list from that member of the source; the value bound before is shown again.
+        ''' Fills the combo's list from that member of the source; it shows the bound value, if any.
         ''' </summary>
         Public Shared Sub BindDropDown(ByVal combo As MultiColumnCombo, ByVal dataSource As Object, ByVal dataMember As String, ByVal displayMember As String, ByVal valueMember As String)
             combo.DisplayMember = displayMember
@@ -84,6 +84,8 @@ Namespace Telroro.Framework.Windows.Helper
             Else
                 combo.DataSource = CType(combo.BindingContext(dataSource, dataMember), CurrencyManager).List
             End If
+            ' Filling the list selects its first item; the selection is the bound value or nothing.
+            combo.SelectedIndex = -1
             For Each binding As Binding In combo.DataBindings
                 binding.ReadValue()
             Next

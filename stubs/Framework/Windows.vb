@@ -160,7 +160,8 @@ Namespace Telroro.Framework.Windows.Forms
     Public Class FormUtil
 
         ''' <summary>
-        ''' Commits the edits still open in the form's grids and bound controls into the data set.
+        ''' Commits the edits still open in the form's grids and bound controls into the data set: the
+        ''' grids' cell edits, the value of the focused bound control and every binding's current row.
         ''' </summary>
         Public Shared Sub HandleIncompleteEditingOnClosingForm(ByVal form As Form, ByVal dataSet As DataSet)
             CommitControls(form.Controls)
@@ -174,15 +175,28 @@ Namespace Telroro.Framework.Windows.Forms
                 If TypeOf ctl Is DataGridView Then
                     CType(ctl, DataGridView).EndEdit()
                 End If
+                If ctl.Focused Then
+                    For Each bound As Binding In ctl.DataBindings
+                        If bound.IsBinding AndAlso bound.BindingManagerBase.Count > 0 AndAlso Differs(bound) Then
+                            bound.WriteValue()
+                        End If
+                    Next
+                End If
                 For Each bound As Binding In ctl.DataBindings
-                    If bound.IsBinding AndAlso bound.BindingManagerBase.Count > 0 Then
-                        bound.WriteValue()
-                    End If
                     bound.BindingManagerBase.EndCurrentEdit()
                 Next
                 CommitControls(ctl.Controls)
             Next
         End Sub
+
+        ''' <summary>
+        ''' True when the control shows another value than the row holds.
+        ''' </summary>
+        Private Shared Function Differs(ByVal bound As Binding) As Boolean
+            Dim shown As Object = bound.Control.GetType().GetProperty(bound.PropertyName).GetValue(bound.Control, Nothing)
+            Dim stored As Object = CType(bound.BindingManagerBase.Current, DataRowView)(bound.BindingMemberInfo.BindingField)
+            Return Convert.ToString(shown) <> Convert.ToString(stored)
+        End Function
 
     End Class
 

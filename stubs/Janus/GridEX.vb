@@ -31,7 +31,6 @@ Namespace Janus.Windows.GridEX
         Private _selectionMode As SelectionMode = SelectionMode.SingleSelection
         Private _totalRow As InheritableBoolean = InheritableBoolean.Default
         Private _rootTable As GridEXTable = New GridEXTable()
-        Private ReadOnly _totalRowFormatStyle As GridEXFormatStyle
 
         ''' <summary>
         ''' The filter text box shown at the top when FilterMode is Automatic.
@@ -56,7 +55,7 @@ Namespace Janus.Windows.GridEX
 
         Public Sub New()
             MyBase.New()
-            Me._totalRowFormatStyle = New GridEXFormatStyle(Me)
+            Me.TotalRowFormatStyle = New GridEXFormatStyle(Me)
             Me.filterTextBox = New TextBox()
             Me.filterTextBox.Name = "filterTextBox"
             Me.filterTextBox.Visible = False
@@ -183,10 +182,6 @@ Namespace Janus.Windows.GridEX
         ''' The look of the total row.
         ''' </summary>
         Public ReadOnly Property TotalRowFormatStyle As GridEXFormatStyle
-            Get
-                Return Me._totalRowFormatStyle
-            End Get
-        End Property
 
         ''' <summary>
         ''' The table whose columns the grid shows; a new table drops the shown columns.
@@ -275,7 +270,10 @@ Namespace Janus.Windows.GridEX
                 Return
             End If
             Me.totalLabel.Visible = (Me._totalRow = InheritableBoolean.True)
-            Me.totalLabel.Font = New Font(Me.Font, If(Me._totalRowFormatStyle.FontBold = TriState.True, FontStyle.Bold, FontStyle.Regular))
+            Dim style As FontStyle = If(Me.TotalRowFormatStyle.FontBold = TriState.True, FontStyle.Bold, FontStyle.Regular)
+            If Me.totalLabel.Font.Style <> style Then
+                Me.totalLabel.Font = New Font(Me.Font, style)
+            End If
             Dim totals As New List(Of String)
             For Each column As GridEXColumn In Me._rootTable.Columns
                 If column.AggregateFunction = AggregateFunction.Sum Then
@@ -451,13 +449,7 @@ Namespace Janus.Windows.GridEX
     ''' </summary>
     Public Class GridEXTable
 
-        Private ReadOnly _columns As New GridEXColumnCollection()
-
-        Public ReadOnly Property Columns As GridEXColumnCollection
-            Get
-                Return Me._columns
-            End Get
-        End Property
+        Public ReadOnly Property Columns As New GridEXColumnCollection()
 
     End Class
 
@@ -573,26 +565,20 @@ Namespace Janus.Windows.GridEX
     ''' </summary>
     Public Class GridEXRow
 
-        Private ReadOnly _dataRow As Object
-
         Friend Sub New(ByVal dataRow As Object)
-            Me._dataRow = dataRow
+            Me.DataRow = dataRow
         End Sub
 
         ''' <summary>
         ''' The bound item: a DataRowView.
         ''' </summary>
         Public ReadOnly Property DataRow As Object
-            Get
-                Return Me._dataRow
-            End Get
-        End Property
 
         ''' <summary>
         ''' Deletes the row from the data.
         ''' </summary>
         Public Sub Delete()
-            CType(Me._dataRow, DataRowView).Delete()
+            CType(Me.DataRow, DataRowView).Delete()
         End Sub
 
     End Class
@@ -620,17 +606,11 @@ Namespace Janus.Windows.GridEX
     Public Class ColumnActionEventArgs
         Inherits EventArgs
 
-        Private ReadOnly _column As GridEXColumn
-
         Friend Sub New(ByVal column As GridEXColumn)
-            Me._column = column
+            Me.Column = column
         End Sub
 
         Public ReadOnly Property Column As GridEXColumn
-            Get
-                Return Me._column
-            End Get
-        End Property
 
     End Class
 

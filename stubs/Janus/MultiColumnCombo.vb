@@ -50,7 +50,6 @@ Namespace Janus.Windows.GridEX.EditControls
         ''' <summary>
         ''' The selected item's value, or Nothing; Nothing or DBNull selects nothing.
         ''' </summary>
-        <Bindable(True)>
         Public Property Value As Object
             Get
                 If Me.SelectedIndex < 0 Then
