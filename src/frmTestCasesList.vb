@@ -570,7 +570,7 @@ Public Class frmTestCasesList
 
         ' Exactly one row means a case is in the edit buffer. The rows belong to different
         ' datasets and are matched by GID.
-        If testCaseDataSet._TestCases.Rows.Count = 1 Then
+        If testCaseDataSet._TestCases.Rows.Count = 1 AndAlso testCaseDataSet._TestCases.Rows(0).RowState <> DataRowState.Added Then
             ' Test Case is in edit mode or it was in edit mode.
             ' Test Case row from testCaseDataSet is the same row with test case row from testCasesDataSet due to merge operation in OnEditTestCase or OnNewTestCase methods.
 

@@ -80,6 +80,27 @@ Public Module TestData
     End Function
 
     ''' <summary>
+    ''' Saves a list of those test cases, numbered 1, 2, ... in the root namespace; returns its GID.
+    ''' </summary>
+    Public Function SaveList(ByVal name As String, ByVal ParamArray testCaseGIDs() As Guid) As Guid
+        Dim data As New Telroro.Tests.BE.Lists()
+        Dim list As Telroro.Tests.BE.Lists.ListsRow = data._Lists.NewListsRow()
+        list.GID = Guid.NewGuid()
+        list.Name = name
+        data._Lists.AddListsRow(list)
+        For i As Integer = 0 To testCaseGIDs.Length - 1
+            Dim item As Telroro.Tests.BE.Lists.ListItemsRow = data.ListItems.NewListItemsRow()
+            item.GID = Guid.NewGuid()
+            item.fListGID = list.GID
+            item.SeqNum = i + 1
+            item.fTestCaseGID = testCaseGIDs(i)
+            data.ListItems.AddListItemsRow(item)
+        Next
+        Telroro.Tests.BLLFactory.Lists.Create().Save(LoginSession.GetCurrentSession(True), data, String.Empty)
+        Return list.GID
+    End Function
+
+    ''' <summary>
     ''' The test case as stored.
     ''' </summary>
     Public Function ReadCase(ByVal gid As Guid) As Telroro.Tests.BE.TestCases

@@ -26,9 +26,17 @@ Public Module Ui
     ''' Clicks the menu item named name of the form's menu.
     ''' </summary>
     Public Sub Menu(ByVal form As Form, ByVal name As String)
-        Dim item As ToolStripItem = form.MainMenuStrip.Items.Find(name, True)(0)
-        item.PerformClick()
-        Application.DoEvents()
+        For Each top As ToolStripMenuItem In Find(Of MenuStrip)(form, "MenuStrip1").Items
+            For Each item As ToolStripItem In top.DropDownItems
+                If item.Name = name Then
+                    top.ShowDropDown()
+                    item.PerformClick()
+                    Application.DoEvents()
+                    Return
+                End If
+            Next
+        Next
+        Assert.True(False, "No menu item " & name)
     End Sub
 
     ''' <summary>
@@ -56,19 +64,28 @@ Public Module Ui
 #Region " Dialogs "
 
     ''' <summary>
+    ''' How many Answering calls are running; only the innermost answers dialogs.
+    ''' </summary>
+    Private depth As Integer = 0
+
+    ''' <summary>
     ''' Runs the action and answers the dialogs it opens, in order: an answer is the text of the button
-    ''' to click, or an Action(Of Form) that handles the dialog. Returns the texts the dialogs showed.
+    ''' to click, or an Action(Of Form) that handles the dialog. An answer runs from the dialog's own
+    ''' message loop, so the dialogs it opens in turn take the next answers. Returns the texts the
+    ''' dialogs showed.
     ''' </summary>
     Public Function Answering(ByVal action As Action, ByVal ParamArray answers() As Object) As List(Of String)
         Dim shown As New List(Of String)
         Dim pending As New Queue(Of Object)(answers)
         Dim handled As New HashSet(Of Form)
+        Dim failure As Exception = Nothing
+        Dim level As Integer = depth + 1
         Dim timer As New Timer()
         timer.Interval = 40
         AddHandler timer.Tick,
             Sub()
                 Dim dialog As Form = TopDialog()
-                If dialog Is Nothing OrElse handled.Contains(dialog) Then
+                If level <> depth OrElse dialog Is Nothing OrElse handled.Contains(dialog) Then
                     Return
                 End If
                 handled.Add(dialog)
@@ -78,19 +95,32 @@ Public Module Ui
                     Return
                 End If
                 Dim answer As Object = pending.Dequeue()
-                If TypeOf answer Is String Then
-                    ClickButton(dialog, CStr(answer))
-                Else
-                    CType(answer, Action(Of Form))(dialog)
-                End If
+                dialog.BeginInvoke(CType(
+                    Sub()
+                        Try
+                            If TypeOf answer Is String Then
+                                ClickButton(dialog, CStr(answer))
+                            Else
+                                CType(answer, Action(Of Form))(dialog)
+                            End If
+                        Catch ex As Exception
+                            failure = If(failure, ex)
+                            dialog.Close()
+                        End Try
+                    End Sub, MethodInvoker))
             End Sub
+        depth = level
         timer.Start()
         Try
             action()
         Finally
             timer.Stop()
             timer.Dispose()
+            depth = level - 1
         End Try
+        If failure IsNot Nothing Then
+            Throw New InvalidOperationException("A dialog's answer failed; shown: " & String.Join(" | ", shown), failure)
+        End If
         Assert.True(pending.Count = 0, "Dialogs not shown; shown: " & String.Join(" | ", shown))
         Return shown
     End Function

@@ -382,6 +382,18 @@ Namespace Janus.Windows.GridEX
         End Sub
 
         ''' <summary>
+        ''' When a bound row goes, the row the grid makes current is also the bound current row, so the
+        ''' form's editors show the row the grid marks.
+        ''' </summary>
+        Protected Overrides Sub OnRowsRemoved(ByVal e As DataGridViewRowsRemovedEventArgs)
+            MyBase.OnRowsRemoved(e)
+            Dim manager As CurrencyManager = Me.Manager
+            If manager IsNot Nothing AndAlso Me.CurrentCell IsNot Nothing AndAlso Me.CurrentCell.RowIndex < manager.Count Then
+                manager.Position = Me.CurrentCell.RowIndex
+            End If
+        End Sub
+
+        ''' <summary>
         ''' A click on a check box ends the edit at once, so the data row holds the new value.
         ''' </summary>
         Protected Overrides Sub OnCellContentClick(ByVal e As DataGridViewCellEventArgs)
