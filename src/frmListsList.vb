@@ -78,7 +78,7 @@ Public Class frmListsList
             .GroupByBoxVisible = False
             .FilterMode = Janus.Windows.GridEX.FilterMode.None
             .ColumnAutoResize = False
-            .SelectionMode = Janus.Windows.GridEX.SelectionMode.SingleSelection
+            .SelectionMode = Janus.Windows.GridEX.SelectionMode.MultipleSelection
             ' Items are shown ordered by SeqNum. The view tracks edits, so changing a SeqNum
             ' reorders the grid.
             listItemsDataView = New DataView(listDataSet.ListItems, String.Empty, "SeqNum", DataViewRowState.CurrentRows)

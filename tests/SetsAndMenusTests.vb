@@ -37,8 +37,8 @@ Public Class SetsAndMenusTests
     <Fact>
     Public Sub SetsWindowRunsASetFileAndReportsItsFailures()
         TestData.Reset()
-        Dim passing As Guid = TestData.SaveList("Passing", TestData.SaveCase("Good", String.Empty, TestData.Act()))
-        Dim failing As Guid = TestData.SaveList("Failing", TestData.SaveCase("Bad", String.Empty, TestData.Act(String.Empty)))
+        Dim passing As Guid = TestData.SaveList("Passing", False, TestData.SaveCase("Good", String.Empty, TestData.Act()))
+        Dim failing As Guid = TestData.SaveList("Failing", False, TestData.SaveCase("Bad", String.Empty, TestData.Act(String.Empty)))
         Dim goodSet As Guid = Guid.NewGuid()
         Dim badSet As Guid = Guid.NewGuid()
         Dim missingSet As Guid = Guid.NewGuid()

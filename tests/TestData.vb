@@ -80,20 +80,26 @@ Public Module TestData
     End Function
 
     ''' <summary>
-    ''' Saves a list of those test cases, numbered 1, 2, ... in the root namespace; returns its GID.
+    ''' Saves a list in the root namespace with one item per case, named as the case and numbered
+    ''' 1, 2, ...; returns its GID.
     ''' </summary>
-    Public Function SaveList(ByVal name As String, ByVal ParamArray testCaseGIDs() As Guid) As Guid
+    Public Function SaveList(ByVal name As String, ByVal threads As Boolean, ByVal ParamArray cases() As Guid) As Guid
         Dim data As New Telroro.Tests.BE.Lists()
         Dim list As Telroro.Tests.BE.Lists.ListsRow = data._Lists.NewListsRow()
         list.GID = Guid.NewGuid()
         list.Name = name
+        list.Description = name & " description"
+        list.ExecuteInThreads = threads
         data._Lists.AddListsRow(list)
-        For i As Integer = 0 To testCaseGIDs.Length - 1
+        For i As Integer = 0 To cases.Length - 1
+            Dim testCase As DataRow = ReadCase(cases(i))._TestCases.Rows(0)
             Dim item As Telroro.Tests.BE.Lists.ListItemsRow = data.ListItems.NewListItemsRow()
             item.GID = Guid.NewGuid()
             item.fListGID = list.GID
             item.SeqNum = i + 1
-            item.fTestCaseGID = testCaseGIDs(i)
+            item.fTestCaseGID = cases(i)
+            item.Name = testCase("Name").ToString()
+            item.Description = testCase("Description").ToString()
             data.ListItems.AddListItemsRow(item)
         Next
         Telroro.Tests.BLLFactory.Lists.Create().Save(LoginSession.GetCurrentSession(True), data, String.Empty)

@@ -70,14 +70,14 @@ Public Module Ui
 
     ''' <summary>
     ''' Runs the action and answers the dialogs it opens, in order: an answer is the text of the button
-    ''' to click, or an Action(Of Form) that handles the dialog. An answer runs from the dialog's own
-    ''' message loop, so the dialogs it opens in turn take the next answers. Returns the texts the
-    ''' dialogs showed.
+    ''' to click, or an Action(Of Form) that handles the dialog. Forms open before the call are not
+    ''' answered. An answer runs from the dialog's own message loop, so the dialogs it opens in turn
+    ''' take the next answers. Returns the texts the dialogs showed.
     ''' </summary>
     Public Function Answering(ByVal action As Action, ByVal ParamArray answers() As Object) As List(Of String)
         Dim shown As New List(Of String)
         Dim pending As New Queue(Of Object)(answers)
-        Dim handled As New HashSet(Of Form)
+        Dim handled As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim failure As Exception = Nothing
         Dim level As Integer = depth + 1
         Dim timer As New Timer()

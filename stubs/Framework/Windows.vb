@@ -162,13 +162,34 @@ Namespace Telroro.Framework.Windows.Forms
         ''' <summary>
         ''' Commits the edits still open in the form's grids and bound controls into the data set: the
         ''' grids' cell edits, the value of the focused bound control and every binding's current row.
+        ''' A row that holds only the values it was read with counts as unchanged.
         ''' </summary>
         Public Shared Sub HandleIncompleteEditingOnClosingForm(ByVal form As Form, ByVal dataSet As DataSet)
             CommitControls(form.Controls)
             For Each table As DataTable In dataSet.Tables
                 form.BindingContext(dataSet, table.TableName).EndCurrentEdit()
+                ' Closing the form validates every bound control, which writes the value it shows back
+                ' into the row even when it is the same.
+                For Each row As DataRow In table.Rows
+                    If row.RowState = DataRowState.Modified AndAlso Not Edited(row) Then
+                        row.RejectChanges()
+                    End If
+                Next
             Next
         End Sub
+
+        ''' <summary>
+        ''' True when a value of the row shows otherwise than the one it was read with (a null shows
+        ''' as an empty text).
+        ''' </summary>
+        Private Shared Function Edited(ByVal row As DataRow) As Boolean
+            For Each column As DataColumn In row.Table.Columns
+                If Convert.ToString(row(column, DataRowVersion.Original)) <> Convert.ToString(row(column)) Then
+                    Return True
+                End If
+            Next
+            Return False
+        End Function
 
         Private Shared Sub CommitControls(ByVal controls As Control.ControlCollection)
             For Each ctl As Control In controls

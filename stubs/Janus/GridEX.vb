@@ -309,7 +309,21 @@ Namespace Janus.Windows.GridEX
             Me.UpdateTotal()
         End Sub
 
+        ''' <summary>
+        ''' Recomputes the total. When a row moves (its sort value changed), the current row stays on
+        ''' the same item, which may now have another index.
+        ''' </summary>
         Private Sub OnBoundListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+            Dim manager As CurrencyManager = Me.Manager
+            If e.ListChangedType = ListChangedType.ItemMoved AndAlso manager IsNot Nothing Then
+                If manager.Position = e.OldIndex Then
+                    manager.Position = e.NewIndex
+                ElseIf e.OldIndex < manager.Position AndAlso manager.Position <= e.NewIndex Then
+                    manager.Position -= 1
+                ElseIf e.NewIndex <= manager.Position AndAlso manager.Position < e.OldIndex Then
+                    manager.Position += 1
+                End If
+            End If
             Me.UpdateTotal()
         End Sub
 
