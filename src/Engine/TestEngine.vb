@@ -1,7 +1,6 @@
 Imports System.Linq
 Imports Telroro.Framework.Platform
 Imports Telroro.Framework.Platform.DevPatterns.Observer
-Imports Telroro.Framework.Helpers.Configurations
 Imports Telroro.Tests.IEngine.Exceptions
 Imports EngineMessage = Telroro.Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)
 
@@ -58,7 +57,7 @@ Namespace Global.Telroro.Tests.Engine
         ''' </summary>
         Public Sub ExecuteSet(ByVal session As ESSession, ByVal setGID As Guid, ByVal context As Object) Implements IEngine.Engine.ExecuteSet
             Me.stopRequested = False
-            Dim dataRoot As String = ESConstants.GetDirectoryPath(ESDirectoryPath.__Path__Files) & Sections.Settings("Tests.xml", "XMLFiles_Directory")
+            Dim dataRoot As String = BLL.XmlFileStore(Of DataSet).DataRoot()
             Dim setDataSet As New DataSet()
             setDataSet.ReadXml(IO.Path.Combine(dataRoot, "Sets", setGID.ToString() & ".xml"))
             Dim failures As New List(Of KeyValuePair(Of String, Exception))
