@@ -144,18 +144,6 @@ Namespace Global.Telroro.Tests.BE
             End Property
 
             ''' <summary>
-            ''' The comment.
-            ''' </summary>
-            Public Property Comment As String
-                Get
-                    Return CStr(TypedRowValue.Read(Me, "Comment"))
-                End Get
-                Set(ByVal value As String)
-                    Me("Comment") = value
-                End Set
-            End Property
-
-            ''' <summary>
             ''' Whether the list's test cases run at the same time, each on its own thread.
             ''' </summary>
             Public Property ExecuteInThreads As Boolean
@@ -164,18 +152,6 @@ Namespace Global.Telroro.Tests.BE
                 End Get
                 Set(ByVal value As Boolean)
                     Me("ExecuteInThreads") = value
-                End Set
-            End Property
-
-            ''' <summary>
-            ''' The namespace the list is kept in; empty for the root.
-            ''' </summary>
-            Public Property [Namespace] As String
-                Get
-                    Return CStr(TypedRowValue.Read(Me, "Namespace"))
-                End Get
-                Set(ByVal value As String)
-                    Me("Namespace") = value
                 End Set
             End Property
 

@@ -152,18 +152,6 @@ Namespace Global.Telroro.Tests.BE
             End Property
 
             ''' <summary>
-            ''' The comment.
-            ''' </summary>
-            Public Property Comment As String
-                Get
-                    Return CStr(TypedRowValue.Read(Me, "Comment"))
-                End Get
-                Set(ByVal value As String)
-                    Me("Comment") = value
-                End Set
-            End Property
-
-            ''' <summary>
             ''' The result of the last run.
             ''' </summary>
             Public Property Result As String
@@ -172,18 +160,6 @@ Namespace Global.Telroro.Tests.BE
                 End Get
                 Set(ByVal value As String)
                     Me("Result") = value
-                End Set
-            End Property
-
-            ''' <summary>
-            ''' The namespace the case is kept in; empty for the root.
-            ''' </summary>
-            Public Property [Namespace] As String
-                Get
-                    Return CStr(TypedRowValue.Read(Me, "Namespace"))
-                End Get
-                Set(ByVal value As String)
-                    Me("Namespace") = value
                 End Set
             End Property
 
