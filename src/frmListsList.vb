@@ -38,6 +38,17 @@ Public Class frmListsList
         Me.emptyNextLevelGID = Guid.NewGuid()
         Me.backNextLevelGID = Guid.NewGuid()
         Me.nextLevelNamespaceCombo_ValueChanged_Locked = True
+        AddHandler Me.listDataSet._Lists.TableCleared, AddressOf OnEditBufferCleared
+    End Sub
+
+    ''' <summary>
+    ''' Once the edit buffer is emptied, the editors bound to it show nothing.
+    ''' </summary>
+    Private Sub OnEditBufferCleared(ByVal sender As Object, ByVal e As DataTableClearEventArgs)
+        For Each editor As TextBox In New TextBox() {Me.listNameTextBox, Me.listDescriptionTextBox, Me.listCommentTextBox}
+            editor.Text = String.Empty
+        Next
+        Me.listExecuteInThreadsCheckBox.Checked = False
     End Sub
 #End Region
 

@@ -72,6 +72,17 @@ Public Class frmTestCasesList
         Me.emptyNextLevelGID = Guid.NewGuid()
         Me.backNextLevelGID = Guid.NewGuid()
         Me.nextLevelNamespaceCombo_ValueChanged_Locked = True
+        AddHandler Me.testCaseDataSet._TestCases.TableCleared, AddressOf OnEditBufferCleared
+    End Sub
+
+    ''' <summary>
+    ''' Once the edit buffer is emptied, the editors bound to it show nothing.
+    ''' </summary>
+    Private Sub OnEditBufferCleared(ByVal sender As Object, ByVal e As DataTableClearEventArgs)
+        For Each editor As TextBox In New TextBox() {Me.testCaseNameTextBox, Me.testCaseDescriptionTextBox, Me.testCaseCommentTextBox, Me.actionSeqNumTextBox, Me.actionNameTextBox, Me.actionDescriptionTextBox, Me.actionParamsTextBox}
+            editor.Text = String.Empty
+        Next
+        Me.actionTypeCombo.Value = Nothing
     End Sub
 #End Region
 

@@ -224,6 +224,7 @@ Public Class ListsWindowTests
 
                 combo.SelectedIndex = 2
                 Assert.Equal("A", Ui.Find(Of TextBox)(lists, "currentNamespaceTextBox").Text)
+                Assert.Equal(New Object() {String.Empty, String.Empty, False}, New Object() {Ui.Find(Of TextBox)(lists, "listNameTextBox").Text, Ui.Find(Of TextBox)(lists, "listCommentTextBox").Text, Ui.Find(Of CheckBox)(lists, "listExecuteInThreadsCheckBox").Checked})
                 Assert.Empty(TestData.GridNames(grid))
                 Assert.Equal(0, Ui.Find(Of DataGridView)(lists, "listItemsGrid").Rows.Count)
                 combo.SelectedIndex = 0

@@ -18,4 +18,33 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExceptionThatAClickLetsEscapeIsReportedAndTheWindowStays()
+        TestData.Reset()
+        Dim main As Form = Nothing
+        Dim reported As Boolean = False
+        Dim stayed As Boolean = False
+        Dim ticks As Integer = 0
+        Dim driver As New Timer() With {.Interval = 50}
+        AddHandler driver.Tick,
+            Sub()
+                ticks += 1
+                If Application.OpenForms.Count > 1 Then
+                    reported = True
+                ElseIf main Is Nothing Then
+                    main = Application.OpenForms(0)
+                    Ui.PointerClick(Ui.Find(Of Button)(main, "addActionButton"))
+                ElseIf reported OrElse ticks > 200 Then
+                    driver.Stop()
+                    stayed = main.Visible
+                    main.Close()
+                End If
+            End Sub
+        driver.Start()
+        Dim shown As List(Of String) = Ui.Answering(AddressOf Telroro.Tests.WinForms.Program.Main, "OK")
+        driver.Dispose()
+        Assert.True(stayed)
+        Assert.StartsWith("There is no row at position 0.", shown(0))
+    End Sub
+
 End Class

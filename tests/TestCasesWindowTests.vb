@@ -131,6 +131,17 @@ Public Class TestCasesWindowTests
     End Sub
 
     <Fact>
+    Public Sub EditorsGoBlankWhenANamespaceChangeEmptiesTheEditBuffer()
+        TestData.Reset("A")
+        TestData.SaveCase("Login", String.Empty, TestData.Act())
+        Using main As Form = OpenEditing("Login")
+            Dim editors() As String = {"testCaseNameTextBox", "testCaseDescriptionTextBox", "actionTypeCombo", "actionSeqNumTextBox", "actionNameTextBox", "actionParamsTextBox"}
+            Pick(main, "nextLevelNamespaceCombo", "A")
+            Assert.All(editors, Sub(name As String) Assert.Equal(String.Empty, Text(main, name)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NewCaseIsSavedAndListedAfterRefresh()
         TestData.Reset()
         Using main As Form = Ui.Open(New Telroro.Tests.WinForms.frmTestCasesList())
@@ -287,6 +298,21 @@ Public Class TestCasesWindowTests
             Assert.Equal(New String() {"1 T action 4", "3 T action 1", "4 T action 3", "5 T action 3", "6 T action 1", "7 T action 4"}, ShownActions(main))
         End Using
         Assert.Equal(New String() {"1 T action 4", "3 T action 1", "4 T action 3", "5 T action 3", "6 T action 1", "7 T action 4"}, StoredActions(login))
+    End Sub
+
+    <Fact>
+    Public Sub CopiedActionKeepsItsTextsWhenFocusLeavesTheType()
+        TestData.Reset()
+        Dim login As Guid = TestData.SaveCase("Login", String.Empty, TestData.Act("MSGID=X"))
+        Using main As Form = OpenEditing("Login")
+            Ui.Click(main, "copyActionButton")
+            Ui.Find(Of Control)(main, "actionsGrid").Focus()
+            Application.DoEvents()
+            Assert.Equal(New String() {"2 Login action 1", "2 Login action 1"}, CurrentAction(main))
+            Assert.Equal("MSGID=X", Text(main, "actionParamsTextBox"))
+            Ui.Click(main, "saveTestCaseButton")
+        End Using
+        Assert.Equal(New String() {"1 Login action 1", "2 Login action 1"}, StoredActions(login))
     End Sub
 
     <Fact>

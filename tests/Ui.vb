@@ -23,6 +23,15 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Clicks the control's middle with the X server's pointer, as a user does; the click arrives
+    ''' through the message loop.
+    ''' </summary>
+    Public Sub PointerClick(ByVal target As Control)
+        Dim middle As Drawing.Point = target.PointToScreen(New Drawing.Point(target.Width \ 2, target.Height \ 2))
+        Process.Start("xdotool", String.Format("mousemove {0} {1} click 1", middle.X, middle.Y))
+    End Sub
+
+    ''' <summary>
     ''' Clicks the menu item named name of the form's menu.
     ''' </summary>
     Public Sub Menu(ByVal form As Form, ByVal name As String)

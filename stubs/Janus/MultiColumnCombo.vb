@@ -14,6 +14,11 @@ Namespace Janus.Windows.GridEX.EditControls
         Private _comboStyle As ComboStyle = ComboStyle.Combo
 
         ''' <summary>
+        ''' True once the selection changed other than through Value, until it is validated.
+        ''' </summary>
+        Private valueModified As Boolean
+
+        ''' <summary>
         ''' The columns shown side by side in the drop-down.
         ''' </summary>
         Friend ReadOnly DropDownColumns As New List(Of GridEXColumn)
@@ -68,14 +73,26 @@ Namespace Janus.Windows.GridEX.EditControls
                     Next
                 End If
                 Me.SelectedIndex = index
+                Me.valueModified = False
             End Set
         End Property
 #End Region
 
 #Region "Overrides"
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+            Me.valueModified = True
             MyBase.OnSelectedIndexChanged(e)
             RaiseEvent ValueChanged(Me, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>
+        ''' Only a changed selection is validated, so a binding writes its source only then.
+        ''' </summary>
+        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+            If Me.valueModified Then
+                Me.valueModified = False
+                MyBase.OnValidating(e)
+            End If
         End Sub
 
         ''' <summary>
