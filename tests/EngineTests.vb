@@ -14,7 +14,7 @@ Public Class EngineTests
     ''' sends STOP_TESTCASE_EXECUTION back to the engine at PRE_EXECUTE_ACTION of the action named StopAt.
     ''' </summary>
     Private Class Recorder
-        Implements IObserver(Of EngineMessage), EngineMessage
+        Implements IObserver(Of EngineMessage)
 
         Public ReadOnly Seen As New List(Of String)
         Public ReadOnly Names As New Dictionary(Of Object, String)
@@ -35,21 +35,9 @@ Public Class EngineTests
             Dim values As IEnumerable(Of String) = From entry As KeyValuePair(Of String, Object) In m.GetBody() Select entry.Key & "=" & If(Me.Names.ContainsKey(entry.Value), Me.Names(entry.Value), "?")
             Me.Seen.Add(m.GetHeader() & " " & String.Join(",", values))
             If m.GetHeader() = "PRE_EXECUTE_ACTION" AndAlso Me.Names(m.GetBody()("actionGID")) = Me.StopAt Then
-                Me.Engine.UpdateObserver(Me)
+                Me.Engine.UpdateObserver(New StopMessage())
             End If
         End Sub
-
-        Public Function GetHeader() As String Implements EngineMessage.GetHeader
-            Return "STOP_TESTCASE_EXECUTION"
-        End Function
-
-        Public Function GetBody() As IDictionary(Of String, Object) Implements EngineMessage.GetBody
-            Return New Dictionary(Of String, Object)
-        End Function
-
-        Public Function GetAttacments() As Object Implements EngineMessage.GetAttacments
-            Return Nothing
-        End Function
     End Class
 
     ''' <summary>
@@ -158,7 +146,7 @@ Public Class EngineTests
 
         ' A stop that arrives between runs of the same engine does not stop the next run.
         recorder.StopAt = String.Empty
-        recorder.Engine.UpdateObserver(recorder)
+        recorder.Engine.UpdateObserver(New StopMessage())
         Dim engine As Telroro.Tests.IEngine.Engine = CType(recorder.Engine, Telroro.Tests.IEngine.Engine)
         recorder.Seen.Clear()
         engine.ExecuteTestCase(LoginSession.GetCurrentSession(True), gid, New Dictionary(Of String, Object), Nothing)

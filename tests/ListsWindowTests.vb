@@ -147,25 +147,6 @@ Public Class ListsWindowTests
     End Class
 
     ''' <summary>
-    ''' The stop request the Stop button sends.
-    ''' </summary>
-    Private Class StopMessage
-        Implements Msg
-
-        Public Function GetHeader() As String Implements Msg.GetHeader
-            Return "STOP_TESTCASE_EXECUTION"
-        End Function
-
-        Public Function GetBody() As IDictionary(Of String, Object) Implements Msg.GetBody
-            Return New Dictionary(Of String, Object)
-        End Function
-
-        Public Function GetAttacments() As Object Implements Msg.GetAttacments
-            Return Nothing
-        End Function
-    End Class
-
-    ''' <summary>
     ''' Saves root test cases with that many library actions each.
     ''' </summary>
     Private Shared Function Cases(ByVal actions As Integer, ByVal ParamArray names() As String) As Guid()

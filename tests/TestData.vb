@@ -1,5 +1,6 @@
 Imports System.IO
 Imports Telroro.Framework.Windows.Components
+Imports Msg = Telroro.Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)
 
 ''' <summary>
 ''' The data folder of the program under test, written the way the program's layers write it.
@@ -125,3 +126,22 @@ Public Module TestData
     End Function
 
 End Module
+
+''' <summary>
+''' The stop request the Stop button sends.
+''' </summary>
+Friend Class StopMessage
+    Implements Msg
+
+    Public Function GetHeader() As String Implements Msg.GetHeader
+        Return "STOP_TESTCASE_EXECUTION"
+    End Function
+
+    Public Function GetBody() As IDictionary(Of String, Object) Implements Msg.GetBody
+        Return New Dictionary(Of String, Object)
+    End Function
+
+    Public Function GetAttacments() As Object Implements Msg.GetAttacments
+        Return Nothing
+    End Function
+End Class
