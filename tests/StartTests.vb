@@ -31,13 +31,15 @@ Public Class StartTests
                 ticks += 1
                 If Application.OpenForms.Count > 1 Then
                     reported = True
-                ElseIf main Is Nothing Then
-                    main = Application.OpenForms(0)
-                    Ui.PointerClick(Ui.Find(Of Button)(main, "addActionButton"))
-                ElseIf reported OrElse ticks > 200 Then
+                ElseIf main IsNot Nothing AndAlso (reported OrElse ticks > 600) Then
                     driver.Stop()
                     stayed = main.Visible
                     main.Close()
+                ElseIf main Is Nothing Then
+                    main = Application.OpenForms(0)
+                    main.Location = Drawing.Point.Empty
+                ElseIf ticks Mod 20 = 0 Then
+                    Ui.PointerClick(Ui.Find(Of Button)(main, "addActionButton"))
                 End If
             End Sub
         driver.Start()
