@@ -529,9 +529,13 @@ Public Class frmListsList
         For Each listItem As Lists.ListItemsRow In listItems
             listItem.GID = Guid.NewGuid()
         Next
-        ' The copy's rows are accepted before the merge. The name and description changes below
-        ' then mark the list row modified, so the editor has pending changes.
+        ' The copy's rows are accepted and then marked added before the merge, so saving inserts
+        ' the list and its items as new ones.
         newListDS.AcceptChanges()
+        newList.SetAdded()
+        For Each listItem As Lists.ListItemsRow In listItems
+            listItem.SetAdded()
+        Next
         listDataSet.Clear()
         listDataSet.Merge(newListDS)
         Dim currentList As Lists.ListsRow = listDataSet._Lists.Rows(0)
@@ -611,8 +615,10 @@ Public Class frmListsList
                 End If
             End If
             Try
-                ' The stop button is enabled only for the run; Finally disables it again.
+                ' The stop button is enabled, and the run button disabled, only for the run;
+                ' Finally switches them back.
                 stopListExecutionButton.Enabled = True
+                runListButton.Enabled = False
                 Try
                     ESCursor.WaitOn(False)
                     testEngine.ExecuteList(session, list.GID, Nothing)
@@ -649,6 +655,7 @@ Public Class frmListsList
                 runListProgressBar.Value = 0
                 runListInfoLabel.Text = String.Empty
                 stopListExecutionButton.Enabled = False
+                runListButton.Enabled = True
             End Try
         Else
             ' do nothing
@@ -750,6 +757,8 @@ Public Class frmListsList
                             End If
                         End If
                     End If
+                    ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
+                    .Dispose()
                 End With
             Case listDataSet.ListItems.DescriptionColumn.ColumnName
                 Dim row As Janus.Windows.GridEX.GridEXRow = listItemsGrid.GetRow()
@@ -776,6 +785,8 @@ Public Class frmListsList
                             End If
                         End If
                     End If
+                    ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
+                    .Dispose()
                 End With
 
         End Select
@@ -1374,6 +1385,10 @@ Public Class frmListsList
 
         Public Sub DetachObserver(ByVal o As Framework.Platform.DevPatterns.Observer.IObserver(Of Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object))) Implements Framework.Platform.DevPatterns.Observer.ISubject(Of Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)).DetachObserver
             observersList.Remove(o)
+            ' The run detaches the last observer when it ends, and the stop button is let go then.
+            If observersList.Count = 0 Then
+                _stopButton = Nothing
+            End If
         End Sub
 
         Public Sub NotifyObservers(ByVal m As Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)) Implements Framework.Platform.DevPatterns.Observer.ISubject(Of Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)).NotifyObservers

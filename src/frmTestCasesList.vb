@@ -261,6 +261,10 @@ Public Class frmTestCasesList
 
         Public Sub DetachObserver(ByVal o As Framework.Platform.DevPatterns.Observer.IObserver(Of Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object))) Implements Framework.Platform.DevPatterns.Observer.ISubject(Of Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)).DetachObserver
             observersList.Remove(o)
+            ' The run detaches the last observer when it ends, and the stop button is let go then.
+            If observersList.Count = 0 Then
+                _stopButton = Nothing
+            End If
         End Sub
 
         Public Sub NotifyObservers(ByVal m As Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)) Implements Framework.Platform.DevPatterns.Observer.ISubject(Of Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSystems.IMessage(Of String, System.Collections.Generic.IDictionary(Of String, Object), Object)).NotifyObservers
@@ -875,10 +879,13 @@ Public Class frmTestCasesList
                 For Each actionRow In testCasesCopyRow.GetActionsRows
                     actionRow.GID = Guid.NewGuid
                 Next
-                ' The copy is accepted before it is merged, so after the merge every row is
-                ' Unchanged. Only the test case row becomes Modified, through the renames below.
-                ' The copied actions stay Unchanged.
+                ' The copy is accepted and then marked Added before it is merged, so saving
+                ' inserts the case and its actions as new ones.
                 testCasesCopy.AcceptChanges()
+                testCasesCopyRow.SetAdded()
+                For Each actionRow In testCasesCopyRow.GetActionsRows
+                    actionRow.SetAdded()
+                Next
 
                 testCaseDataSet.Clear()
                 testCaseDataSet.Merge(testCasesCopy)
@@ -961,9 +968,10 @@ Public Class frmTestCasesList
             End If
 
             Try
-                ' The stop button is enabled only for the duration of a run. The Finally below
-                ' disables it again.
+                ' The stop button is enabled, and the run button disabled, only for the duration
+                ' of a run. The Finally below switches them back.
                 Me.stopTestCaseExecutionButton.Enabled = True
+                Me.runTestCaseButton.Enabled = False
                 Try
                     ESCursor.WaitOn(False)
                     ' Runs synchronously on the UI thread and returns when the case completes or
@@ -1002,6 +1010,7 @@ Public Class frmTestCasesList
                 Me.runTestCaseProgressBar.Value = 0
                 Me.runTestCaseInfoLabel.Text = String.Empty
                 Me.stopTestCaseExecutionButton.Enabled = False
+                Me.runTestCaseButton.Enabled = True
             End Try
 
         End If

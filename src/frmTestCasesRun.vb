@@ -128,6 +128,7 @@ Public Class frmTestCasesRun
             ' results showing.
             instrumentationResultsDataSet = Nothing
             stopActionsExecutionButton.Enabled = True            'Enable stop button to supply execution stop ability
+            runTestCasesButton.Enabled = False                   'Disable the run button so a click during the run starts no second run
             runTestCasesProgressBar.Minimum = 0
             ' There is one step per test case, done on POST_EXECUTE_TESTCASE. With 5 cases the bar
             ' runs from 0 to 5.
@@ -204,6 +205,7 @@ Public Class frmTestCasesRun
             runActionsProgressBar.Value = 0
             runActionsInfoLabel.Text = String.Empty
             stopActionsExecutionButton.Enabled = False    'Disable the stop button to prevent repeated clicks
+            runTestCasesButton.Enabled = True             'Enable the run button for the next run
         End Try
 
         If doAnExecutionStop Then
@@ -658,6 +660,10 @@ Public Class frmTestCasesRun
 
         Public Sub DetachObserver(ByVal o As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object))) Implements ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)).DetachObserver
             Me.observersList.Remove(o)
+            ' The run detaches the last observer when it ends, and the stop button is let go then.
+            If Me.observersList.Count = 0 Then
+                _stopButton = Nothing
+            End If
         End Sub
 
         Public Sub NotifyObservers(ByVal m As IMessage(Of String, IDictionary(Of String, Object), Object)) Implements ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)).NotifyObservers

@@ -329,6 +329,7 @@ Public Class ListsWindowTests
                    AddHandler label.TextChanged,
                        Sub()
                            seen.Add(String.Format("{0} [{1}/{2}]", label.Text, bar.Value, bar.Maximum))
+                           Ui.Find(Of Button)(lists, "runListButton").PerformClick()
                            If label.Text.StartsWith(stopAt) AndAlso stopButton.Enabled Then
                                lists.BeginInvoke(New Action(AddressOf stopButton.PerformClick))
                            End If

@@ -82,6 +82,8 @@ Public Class RunTests
         TestData.SaveCase("Login", String.Empty, TestData.Act(), TestData.Act())
         Using main As Form = EditCase("Login")
             Dim seen As List(Of String) = Texts(main, "runTestCaseInfoLabel")
+            Dim runButton As Button = Ui.Find(Of Button)(main, "runTestCaseButton")
+            AddHandler Ui.Find(Of Label)(main, "runTestCaseInfoLabel").TextChanged, Sub() runButton.PerformClick()
 
             Dim shown As List(Of String) = Ui.Answering(Sub() Ui.Click(main, "runTestCaseButton"), "Yes", "OK")
 
@@ -161,6 +163,35 @@ Public Class RunTests
                 "Test Cases:2/2 - Test Case (" & listed(1) & " - " & listed(1) & " description) execution completed", String.Empty}, caseTexts.ToArray())
             Assert.Contains("Actions:1/2 - Executing Action (Good action 2 - ) ...", actionTexts)
             Assert.Contains("Actions:1/1 - Test Case (Bad - Bad description) execution completed", actionTexts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunWindowIgnoresItsRunButtonWhileItRuns()
+        TestData.Reset()
+        TestData.SaveCase("Bad", String.Empty, Enumerable.Range(1, 20).Select(Function(i As Integer) TestData.Act()).Concat({TestData.Act(String.Empty)}).ToArray())
+        Dim results As New List(Of String)
+        Using main As Form = Ui.Open(New Telroro.Tests.WinForms.frmTestCasesList())
+            Dim shown As List(Of String) = RunSelected(main, New String() {"Bad"},
+                Sub(run As Form)
+                    Dim stopButton As Button = Ui.Find(Of Button)(run, "stopActionsExecutionButton")
+                    Using timer As New Timer() With {.Interval = 1}
+                        AddHandler timer.Tick,
+                            Sub()
+                                If stopButton.Enabled Then
+                                    timer.Stop()
+                                    Ui.Click(run, "runTestCasesButton")
+                                End If
+                            End Sub
+                        timer.Start()
+                        Ui.Click(run, "runTestCasesButton")
+                    End Using
+                    results.AddRange(Values(Ui.Find(Of DataGridView)(run, "testCasesGrid"), "Result"))
+                    run.Close()
+                End Sub, "Yes", "OK")
+
+            Assert.Equal(New String() {"Start running test cases confirmation. Continue?", "Test Cases run completed"}, shown.Skip(1).ToArray())
+            Assert.Equal(New String() {"ERROR"}, results.ToArray())
         End Using
     End Sub
 
