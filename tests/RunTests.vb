@@ -174,18 +174,9 @@ Public Class RunTests
         Using main As Form = Ui.Open(New Telroro.Tests.WinForms.frmTestCasesList())
             Dim shown As List(Of String) = RunSelected(main, New String() {"Bad"},
                 Sub(run As Form)
-                    Dim stopButton As Button = Ui.Find(Of Button)(run, "stopActionsExecutionButton")
-                    Using timer As New Timer() With {.Interval = 1}
-                        AddHandler timer.Tick,
-                            Sub()
-                                If stopButton.Enabled Then
-                                    timer.Stop()
-                                    Ui.Click(run, "runTestCasesButton")
-                                End If
-                            End Sub
-                        timer.Start()
-                        Ui.Click(run, "runTestCasesButton")
-                    End Using
+                    Dim runButton As Button = Ui.Find(Of Button)(run, "runTestCasesButton")
+                    AddHandler Ui.Find(Of Label)(run, "runActionsInfoLabel").TextChanged, Sub() runButton.PerformClick()
+                    Ui.Click(run, "runTestCasesButton")
                     results.AddRange(Values(Ui.Find(Of DataGridView)(run, "testCasesGrid"), "Result"))
                     run.Close()
                 End Sub, "Yes", "OK")
