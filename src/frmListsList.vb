@@ -10,7 +10,6 @@ Imports Telroro.Framework.Platform.DevPatterns.IntegrationPatterns.MessagingSyst
 Imports Telroro.Framework.Helpers.IBLL
 Imports Telroro.Framework.Helpers.BLLFactory
 Imports Telroro.Framework.Helpers.BE
-Imports Telroro.CoreUIIFs.BE
 
 ''' <summary>
 ''' The left side browses the lists of the current namespace in listsDataSet. The right side edits
@@ -256,9 +255,9 @@ Public Class frmListsList
         ' the editor is cleared too, so it does not keep showing a deleted list. A newly added,
         ' unsaved list is never treated as a match.
         If listDataSet._Lists.Rows.Count = 1 Then
-            Dim listForDeletion As Lists.ListsRow = listDataSet._Lists.Rows(0)
-            If listForDeletion.RowState <> DataRowState.Added Then
-                If Object.Equals(list.GID, listForDeletion.GID) Then
+            Dim editedList As Lists.ListsRow = listDataSet._Lists.Rows(0)
+            If editedList.RowState <> DataRowState.Added Then
+                If Object.Equals(list.GID, editedList.GID) Then
                     Dim questionToStartWith As String = "You have selected to delete a list ({0}) while it's in edit mode. Continue and delete it?"
                     Dim questionFormatted As String = String.Empty
                     If Not list.IsNameNull Then
@@ -355,7 +354,7 @@ Public Class frmListsList
 
     Private Sub nextLevelNamespaceCombo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nextLevelNamespaceCombo.ValueChanged
         Dim nextLevelGID As Guid
-        Dim namespaceName As Telroro.Framework.Helpers.BE.Namespaces.NamespacesRow
+        Dim namespaceRow As Telroro.Framework.Helpers.BE.Namespaces.NamespacesRow
         ' ValueChanged also fires when the code itself sets the combo value. The lock flag makes
         ' those programmatic changes return at once, instead of prompting to save and navigating
         ' again.
@@ -413,18 +412,18 @@ Public Class frmListsList
         Else
             ' The sentinel rows are tested before this lookup, so only real namespace rows reach
             ' FindByGID. An unknown GID leaves the current namespace as it is.
-            namespaceName = namespacesDataSet._Namespaces.FindByGID(nextLevelGID)
-            If namespaceName Is Nothing Then
+            namespaceRow = namespacesDataSet._Namespaces.FindByGID(nextLevelGID)
+            If namespaceRow Is Nothing Then
                 ' do nothing
             ElseIf currentNamespaceTextBox.Text = String.Empty Then
-                currentNamespaceTextBox.Text = namespaceName.Name
+                currentNamespaceTextBox.Text = namespaceRow.Name
                 RefreshNextLevelNamespaceCombo()
                 OnRefreshLists()
                 listsGrid.Focus()
             Else
                 ' Child names are appended with a dot: "A.B" plus "C" gives "A.B.C". Each change
                 ' reloads the combo for the new level and the lists grid for the new namespace.
-                currentNamespaceTextBox.Text = currentNamespaceTextBox.Text & "." & namespaceName.Name
+                currentNamespaceTextBox.Text = currentNamespaceTextBox.Text & "." & namespaceRow.Name
                 RefreshNextLevelNamespaceCombo()
                 OnRefreshLists()
                 listsGrid.Focus()
@@ -585,33 +584,33 @@ Public Class frmListsList
             Dim list As Lists.ListsRow = listDataSet._Lists.Rows(0)
             Dim testEngine As IEngine.Engine = EngineFactory.Engine.Create()
 
-            Dim subject As ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
-            Dim observer1 As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
-            Dim observer2 As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
-            Dim observer3 As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
+            Dim engineSubject As ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
+            Dim progressObserver As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
+            Dim uiResponsiveObserver As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
+            Dim engineObserver As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = Nothing
             ' The engine is wired only for the roles it implements. As a subject, it feeds
             ' progress, UI pumping and stop acknowledgements. As an observer, it receives the stop
             ' request from RunListSubject.
             If TypeOf testEngine Is ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)) Then
-                subject = testEngine
-                observer1 = New RunListProgressObserver(session, runListProgressBar, runListInfoLabel)
-                subject.AttachObserver(observer1)
+                engineSubject = testEngine
+                progressObserver = New RunListProgressObserver(session, runListProgressBar, runListInfoLabel)
+                engineSubject.AttachObserver(progressObserver)
                 ' Pumps window messages after each executed action, which lets repaints and a stop
                 ' button click be handled while the run holds this thread.
-                observer2 = New RunListUIResponsiveObserver()
-                subject.AttachObserver(observer2)
+                uiResponsiveObserver = New RunListUIResponsiveObserver()
+                engineSubject.AttachObserver(uiResponsiveObserver)
             End If
             ' A new RunListSubject is created for each run, so its stop flag starts cleared. It
             ' turns a stop button click into a STOP_TESTCASE_EXECUTION message for the engine.
-            Dim sub2 As ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = New RunListSubject(session, stopListExecutionButton, list.GID())
-            Dim obs4 As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = sub2
+            Dim listSubject As ISubject(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = New RunListSubject(session, stopListExecutionButton, list.GID())
+            Dim listSubjectObserver As IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) = listSubject
             If TypeOf testEngine Is IObserver(Of IMessage(Of String, IDictionary(Of String, Object), Object)) Then
-                observer3 = testEngine
-                sub2.AttachObserver(observer3)
-                If subject IsNot Nothing Then
+                engineObserver = testEngine
+                listSubject.AttachObserver(engineObserver)
+                If engineSubject IsNot Nothing Then
                     ' The engine's TESTCASE_EXECUTION_STOPPED reaches RunListSubject through this
                     ' link, so later clicks in the same run are ignored.
-                    subject.AttachObserver(obs4)
+                    engineSubject.AttachObserver(listSubjectObserver)
                 End If
             End If
             Try
@@ -636,20 +635,20 @@ Public Class frmListsList
             Finally
                 ' Every observer attached above is detached whatever the outcome, and the progress
                 ' display is cleared for the next run.
-                If subject IsNot Nothing Then
-                    If observer1 IsNot Nothing Then
-                        subject.DetachObserver(observer1)
+                If engineSubject IsNot Nothing Then
+                    If progressObserver IsNot Nothing Then
+                        engineSubject.DetachObserver(progressObserver)
                     End If
-                    If observer2 IsNot Nothing Then
-                        subject.DetachObserver(observer2)
+                    If uiResponsiveObserver IsNot Nothing Then
+                        engineSubject.DetachObserver(uiResponsiveObserver)
                     End If
-                    If obs4 IsNot Nothing Then
-                        subject.DetachObserver(obs4)
+                    If listSubjectObserver IsNot Nothing Then
+                        engineSubject.DetachObserver(listSubjectObserver)
                     End If
                 End If
-                If observer3 IsNot Nothing Then
-                    If sub2 IsNot Nothing Then
-                        sub2.DetachObserver(observer3)
+                If engineObserver IsNot Nothing Then
+                    If listSubject IsNot Nothing Then
+                        listSubject.DetachObserver(engineObserver)
                     End If
                 End If
                 runListProgressBar.Value = 0
@@ -761,7 +760,6 @@ Public Class frmListsList
                     .Dispose()
                 End With
             Case listDataSet.ListItems.DescriptionColumn.ColumnName
-                Dim row As Janus.Windows.GridEX.GridEXRow = listItemsGrid.GetRow()
                 Dim description As Object = listItemsGrid.GetValue(e.Column.Key)
                 Dim descriptionSearch As String = String.Empty
                 If description IsNot Nothing AndAlso Not Object.Equals(description, DBNull.Value) Then
@@ -825,8 +823,7 @@ Public Class frmListsList
         End If
         ' Starts at 1 because index 0 has already filled the current row.
         For i As Integer = 1 To selectedTestCasesGIDs.Count - 1
-            firstTestCaseGID = selectedTestCasesGIDs(i)
-            add_list_item_appending_at_the_end(firstTestCaseGID)
+            add_list_item_appending_at_the_end(selectedTestCasesGIDs(i))
         Next
     End Sub
 
@@ -1019,9 +1016,9 @@ Public Class frmListsList
         End If
         ' Swaps with the nearest lower SeqNum, not the value minus one, so gaps are kept. With
         ' numbers 1, 3, 7 and the item at 7 selected, it takes 3 and the item at 3 takes 7.
-        Dim maxSeqNum As Integer = previousListItem.SeqNum
+        Dim previousSeqNum As Integer = previousListItem.SeqNum
         previousListItem.SeqNum = currentListItem.SeqNum
-        currentListItem.SeqNum = maxSeqNum
+        currentListItem.SeqNum = previousSeqNum
     End Sub
 
     Private Sub moveDownListItemButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles moveDownListItemButton.Click
@@ -1049,9 +1046,9 @@ Public Class frmListsList
         End If
         ' The same swap as moving up, but toward the nearest higher SeqNum. The last item stays
         ' where it is.
-        Dim maxSeqNum As Integer = nextListItem.SeqNum
+        Dim nextSeqNum As Integer = nextListItem.SeqNum
         nextListItem.SeqNum = currentListItem.SeqNum
-        currentListItem.SeqNum = maxSeqNum
+        currentListItem.SeqNum = nextSeqNum
     End Sub
 
     Private Sub listNameTextBox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles listNameTextBox.KeyUp
@@ -1098,24 +1095,24 @@ Public Class frmListsList
     Private Sub CheckListInEditModeForErrors()
         Dim list As Lists.ListsRow
         Dim listItem As Lists.ListItemsRow
-        Dim question As String
-        Dim formattedQuestion As String
+        Dim errorTemplate As String
+        Dim errorText As String
         For Each list In listDataSet._Lists.Rows
             list.ClearErrors()
             For Each listItem In list.GetListItemsRows
                 listItem.ClearErrors()
                 If listItem.IsfTestCaseGIDNull Then
-                    question = "Select a test case for list item {0}"
-                    formattedQuestion = String.Empty
+                    errorTemplate = "Select a test case for list item {0}"
+                    errorText = String.Empty
                     ' The message names the item by SeqNum, else by name, else by GID.
                     If Not listItem.IsSeqNumNull Then
-                        formattedQuestion = String.Format(question, listItem.SeqNum)
+                        errorText = String.Format(errorTemplate, listItem.SeqNum)
                     ElseIf Not listItem.IsNameNull Then
-                        formattedQuestion = String.Format(question, listItem.Name)
+                        errorText = String.Format(errorTemplate, listItem.Name)
                     Else
-                        formattedQuestion = String.Format(question, listItem.GID)
+                        errorText = String.Format(errorTemplate, listItem.GID)
                     End If
-                    listItem.SetColumnError(listDataSet.ListItems.fTestCaseGIDColumn, formattedQuestion)
+                    listItem.SetColumnError(listDataSet.ListItems.fTestCaseGIDColumn, errorText)
                 End If
             Next
         Next
@@ -1292,22 +1289,22 @@ Public Class frmListsList
                         Dim listItemGID As Guid = CType(m.GetBody()("listItemGID"), Guid)
                         If listDataSet._Lists.Rows.Count = 1 Then
                             Dim listItem As Lists.ListItemsRow = listDataSet.ListItems.FindByGID(listItemGID)
-                            Dim question As String = "Executing Test Case ({0} - {1}) ..."
-                            Dim questionFormatted As String = String.Empty
+                            Dim progressInfoTemplate As String = "Executing Test Case ({0} - {1}) ..."
+                            Dim progressInfoText As String = String.Empty
                             If Not listItem.IsNameNull Then
                                 If Not listItem.IsDescriptionNull Then
-                                    questionFormatted = String.Format(question, listItem.Name, listItem.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, listItem.Name, listItem.Description)
                                 Else
-                                    questionFormatted = String.Format(question, listItem.Name, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, listItem.Name, String.Empty)
                                 End If
                             Else
                                 If Not listItem.IsDescriptionNull Then
-                                    questionFormatted = String.Format(question, listItem.GID, listItem.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, listItem.GID, listItem.Description)
                                 Else
-                                    questionFormatted = String.Format(question, listItem.GID, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, listItem.GID, String.Empty)
                                 End If
                             End If
-                            progressInfo = questionFormatted
+                            progressInfo = progressInfoText
                         End If
                     End If
                     SetProgressLabelText()
@@ -1325,22 +1322,22 @@ Public Class frmListsList
                         listDataSet = listsBO.Read(_session, listGID)
                         If listDataSet._Lists.Rows.Count = 1 Then
                             Dim list As Lists.ListsRow = listDataSet._Lists.Rows(0)
-                            Dim question As String = "List ({0} - {1}) execution completed"
-                            Dim questionFormatted As String = String.Empty
+                            Dim progressInfoTemplate As String = "List ({0} - {1}) execution completed"
+                            Dim progressInfoText As String = String.Empty
                             If Not list.IsNameNull Then
                                 If Not list.IsDescriptionNull Then
-                                    questionFormatted = String.Format(question, list.Name, list.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, list.Name, list.Description)
                                 Else
-                                    questionFormatted = String.Format(question, list.Name, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, list.Name, String.Empty)
                                 End If
                             Else
                                 If Not list.IsDescriptionNull Then
-                                    questionFormatted = String.Format(question, list.GID, list.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, list.GID, list.Description)
                                 Else
-                                    questionFormatted = String.Format(question, list.GID, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, list.GID, String.Empty)
                                 End If
                             End If
-                            progressInfo = questionFormatted
+                            progressInfo = progressInfoText
                         End If
                     End If
                     SetProgressLabelText()
