@@ -149,23 +149,23 @@ Public Class frmTestCasesList
                     If m.GetBody.ContainsKey("actionGID") AndAlso Not testCaseDataSet Is Nothing Then
                         Dim actionGID As Guid = CType(m.GetBody.Item("actionGID"), Guid)
                         If testCaseDataSet._TestCases.Rows.Count = 1 Then
-                            Dim actionRow As BE.TestCases.ActionsRow = CType(testCaseDataSet.Actions.FindByGID(actionGID), BE.TestCases.ActionsRow)
-                            Dim proinfoTemplate As String = "Executing Action ({0} - {1}) ..."
+                            Dim actionRow As BE.TestCases.ActionsRow = testCaseDataSet.Actions.FindByGID(actionGID)
+                            Dim progressInfoTemplate As String = "Executing Action ({0} - {1}) ..."
                             Dim res As String = String.Empty
                             ' The name is preferred, with the GID as a fallback. A missing
                             ' description becomes an empty second field, for example "Executing
                             ' Action (Login - ) ...".
                             If Not actionRow.IsNameNull Then
                                 If Not actionRow.IsDescriptionNull Then
-                                    res = String.Format(proinfoTemplate, actionRow.Name, actionRow.Description)
+                                    res = String.Format(progressInfoTemplate, actionRow.Name, actionRow.Description)
                                 Else
-                                    res = String.Format(proinfoTemplate, actionRow.Name, String.Empty)
+                                    res = String.Format(progressInfoTemplate, actionRow.Name, String.Empty)
                                 End If
                             Else
                                 If Not actionRow.IsDescriptionNull Then
-                                    res = String.Format(proinfoTemplate, actionRow.GID, actionRow.Description)
+                                    res = String.Format(progressInfoTemplate, actionRow.GID, actionRow.Description)
                                 Else
-                                    res = String.Format(proinfoTemplate, actionRow.GID, String.Empty)
+                                    res = String.Format(progressInfoTemplate, actionRow.GID, String.Empty)
                                 End If
                             End If
 
@@ -194,19 +194,19 @@ Public Class frmTestCasesList
                         If testCaseDataSet._TestCases.Rows.Count = 1 Then
                             Dim testCaseRow As BE.TestCases.TestCasesRow = CType(testCaseDataSet._TestCases.Rows(0), BE.TestCases.TestCasesRow)
 
-                            Dim proinfoTemplate As String = "Test Case ({0} - {1}) execution completed"
+                            Dim progressInfoTemplate As String = "Test Case ({0} - {1}) execution completed"
                             Dim res As String = String.Empty
                             If Not testCaseRow.IsNameNull Then
                                 If Not testCaseRow.IsDescriptionNull Then
-                                    res = String.Format(proinfoTemplate, testCaseRow.Name, testCaseRow.Description)
+                                    res = String.Format(progressInfoTemplate, testCaseRow.Name, testCaseRow.Description)
                                 Else
-                                    res = String.Format(proinfoTemplate, testCaseRow.Name, String.Empty)
+                                    res = String.Format(progressInfoTemplate, testCaseRow.Name, String.Empty)
                                 End If
                             Else
                                 If Not testCaseRow.IsDescriptionNull Then
-                                    res = String.Format(proinfoTemplate, testCaseRow.GID, testCaseRow.Description)
+                                    res = String.Format(progressInfoTemplate, testCaseRow.GID, testCaseRow.Description)
                                 Else
-                                    res = String.Format(proinfoTemplate, testCaseRow.GID, String.Empty)
+                                    res = String.Format(progressInfoTemplate, testCaseRow.GID, String.Empty)
                                 End If
                             End If
 
@@ -726,14 +726,14 @@ Public Class frmTestCasesList
         ' also runs when the placeholder entry is chosen, before the empty check below.
         Me.testCaseDataSet.Clear()
 
-        Dim nextNamespaceCombo As Guid = Me.nextLevelNamespaceCombo.Value
+        Dim nextNamespaceGID As Guid = Me.nextLevelNamespaceCombo.Value
 
-        If nextNamespaceCombo.Equals(emptyNextLevelGID) Then
+        If nextNamespaceGID.Equals(emptyNextLevelGID) Then
             ' Nothing Selected do nothing
             Return
         End If
 
-        If nextNamespaceCombo.Equals(backNextLevelGID) Then
+        If nextNamespaceGID.Equals(backNextLevelGID) Then
             ' Back namespace selected
 
             If Me.currentNamespaceTextBox.Text = String.Empty Then
@@ -755,7 +755,7 @@ Public Class frmTestCasesList
                 Me.testCasesGrid.Focus()
             End If
         Else
-            Dim namespaceRow As Framework.Helpers.BE.Namespaces.NamespacesRow = Me.namespacesDataSet._Namespaces.FindByGID(nextNamespaceCombo)
+            Dim namespaceRow As Framework.Helpers.BE.Namespaces.NamespacesRow = Me.namespacesDataSet._Namespaces.FindByGID(nextNamespaceGID)
 
             ' A GID that is not in the loaded level is ignored.
             If namespaceRow Is Nothing Then
@@ -1113,8 +1113,7 @@ Public Class frmTestCasesList
             Dim firstCopiedGID As Guid = Guid.Empty
             Dim lastActionGID As Guid = Guid.Empty
             For Each gid As Guid In selectedActions
-                Dim sourceGID As Guid = gid
-                lastActionGID = copy_action_appending_at_the_end(sourceGID)
+                lastActionGID = copy_action_appending_at_the_end(gid)
                 If firstCopiedGID.Equals(Guid.Empty) Then
                     ' First copied action. In multiple action copy only the selection of the first copied action is important.
                     firstCopiedGID = lastActionGID
@@ -1291,9 +1290,9 @@ Public Class frmTestCasesList
             If Not actionsCurrencyManager Is Nothing AndAlso Not actionsCurrencyManager.DataRow Is Nothing Then
                 actionsCurrencyManager.DataRow.EndEdit()
             End If
-            Dim currentLineSeqNum As Integer = changerRow.SeqNum
+            Dim changerSeqNum As Integer = changerRow.SeqNum
             changerRow.SeqNum = actionRow.SeqNum
-            actionRow.SeqNum = currentLineSeqNum
+            actionRow.SeqNum = changerSeqNum
             If Not actionsCurrencyManager Is Nothing Then
                 ' The view re-sorts by SeqNum after the swap, so the moved row is selected again
                 ' by GID.
@@ -1339,9 +1338,9 @@ Public Class frmTestCasesList
             If Not actionsCurrencyManager Is Nothing AndAlso Not actionsCurrencyManager.DataRow Is Nothing Then
                 actionsCurrencyManager.DataRow.EndEdit()
             End If
-            Dim currentLineSeqNum As Integer = changerRow.SeqNum
+            Dim changerSeqNum As Integer = changerRow.SeqNum
             changerRow.SeqNum = actionRow.SeqNum
-            actionRow.SeqNum = currentLineSeqNum
+            actionRow.SeqNum = changerSeqNum
             If Not actionsCurrencyManager Is Nothing Then
                 actionsCurrencyManager.MoveTo(actionRow.GID)
             End If
