@@ -151,16 +151,16 @@ Public Class frmTestCasesRun
                 Try
                     engine.ExecuteTestCase(session, testCase.GID, New Dictionary(Of String, Object), Nothing)
                     testCase.Result = "OK"
-                Catch ex1 As IEngine.Exceptions.TestCaseExecutionStoppedException
+                Catch ex As IEngine.Exceptions.TestCaseExecutionStoppedException
                     doAnExecutionStop = True
                     testCase.Result = "STOPPED"
-                    testCasesExceptions.Add(testCase.GID, ex1)
+                    testCasesExceptions.Add(testCase.GID, ex)
 
                     ' Break from the Test Cases execution loop 
                     Exit For
-                Catch ex2 As Exception
+                Catch ex As Exception
                     testCase.Result = "ERROR"
-                    testCasesExceptions.Add(testCase.GID, ex2)
+                    testCasesExceptions.Add(testCase.GID, ex)
                 End Try
             Next testCase
 
@@ -623,7 +623,6 @@ Public Class frmTestCasesRun
                         Me.testCaseDataSet = testCasesBO.Read(Me._session, testCaseGID)
 
                         If Me.testCaseDataSet._TestCases.Rows.Count = 1 Then
-                            Dim testCase As BE.TestCases.TestCasesRow = Me.testCaseDataSet._TestCases.Rows(0)
                             ' A duration is recorded only when the GID reads back as exactly one
                             ' test case.
                             Me.testCasesAdmin.AddCounterValue(Me.instrumentationSetGID, testCaseGID, Me.testCaseDurationCounter.DurationInSeconds)
