@@ -2,7 +2,6 @@ Imports Telroro.Framework.Platform
 Imports Telroro.Framework.Helpers
 Imports Telroro.Framework.Windows.Shared
 Imports System.IO
-Imports Telroro.Framework.Device.Input
 Imports Telroro.Framework.Helpers.Configurations
 Imports Telroro.Framework.Windows.Components
 
