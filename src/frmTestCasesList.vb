@@ -151,25 +151,25 @@ Public Class frmTestCasesList
                         If testCaseDataSet._TestCases.Rows.Count = 1 Then
                             Dim actionRow As BE.TestCases.ActionsRow = testCaseDataSet.Actions.FindByGID(actionGID)
                             Dim progressInfoTemplate As String = "Executing Action ({0} - {1}) ..."
-                            Dim res As String = String.Empty
+                            Dim progressInfoText As String = String.Empty
                             ' The name is preferred, with the GID as a fallback. A missing
                             ' description becomes an empty second field, for example "Executing
                             ' Action (Login - ) ...".
                             If Not actionRow.IsNameNull Then
                                 If Not actionRow.IsDescriptionNull Then
-                                    res = String.Format(progressInfoTemplate, actionRow.Name, actionRow.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, actionRow.Name, actionRow.Description)
                                 Else
-                                    res = String.Format(progressInfoTemplate, actionRow.Name, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, actionRow.Name, String.Empty)
                                 End If
                             Else
                                 If Not actionRow.IsDescriptionNull Then
-                                    res = String.Format(progressInfoTemplate, actionRow.GID, actionRow.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, actionRow.GID, actionRow.Description)
                                 Else
-                                    res = String.Format(progressInfoTemplate, actionRow.GID, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, actionRow.GID, String.Empty)
                                 End If
                             End If
 
-                            progressInfo = res
+                            progressInfo = progressInfoText
 
                         End If
                     End If
@@ -195,22 +195,22 @@ Public Class frmTestCasesList
                             Dim testCaseRow As BE.TestCases.TestCasesRow = CType(testCaseDataSet._TestCases.Rows(0), BE.TestCases.TestCasesRow)
 
                             Dim progressInfoTemplate As String = "Test Case ({0} - {1}) execution completed"
-                            Dim res As String = String.Empty
+                            Dim progressInfoText As String = String.Empty
                             If Not testCaseRow.IsNameNull Then
                                 If Not testCaseRow.IsDescriptionNull Then
-                                    res = String.Format(progressInfoTemplate, testCaseRow.Name, testCaseRow.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, testCaseRow.Name, testCaseRow.Description)
                                 Else
-                                    res = String.Format(progressInfoTemplate, testCaseRow.Name, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, testCaseRow.Name, String.Empty)
                                 End If
                             Else
                                 If Not testCaseRow.IsDescriptionNull Then
-                                    res = String.Format(progressInfoTemplate, testCaseRow.GID, testCaseRow.Description)
+                                    progressInfoText = String.Format(progressInfoTemplate, testCaseRow.GID, testCaseRow.Description)
                                 Else
-                                    res = String.Format(progressInfoTemplate, testCaseRow.GID, String.Empty)
+                                    progressInfoText = String.Format(progressInfoTemplate, testCaseRow.GID, String.Empty)
                                 End If
                             End If
 
-                            progressInfo = res
+                            progressInfo = progressInfoText
 
                         End If
                     End If
